@@ -36,6 +36,9 @@ Public Module K1000Reflector
                 ' The callback takes no parameters and runs in the other domain, so input and
                 ' output pass through the domain's data store.
                 tempDomain.SetData("K1000ExeName", exeName)
+                ' The other domain has no entry assembly to name an application data folder, so it
+                ' logs to this domain's file.
+                tempDomain.SetData(LOG_FILE_DATA_NAME, GetLogFilePath())
 
                 ' This call creates the assembly in the teop (helper) AppDomain
                 ' calls the callback, and grabs the value.
@@ -108,6 +111,7 @@ Public Module K1000Reflector
             version = GetFieldValueAsStringForFieldName(targetItems(0), "K1000_PRODUCT_VERSION")
         Catch ex As Exception
             Console.WriteLine(ex.ToString())
+            LogInFile(0, $"Exception in GetK1000VersionUsingTempAppDomainCallback: {ex.ToString()}")
         End Try
 
         thisDomain.SetData("K1000Version", version)
@@ -123,8 +127,10 @@ Public Module K1000Reflector
     Public Function GetFieldValueAsStringForFieldName(type As Type, fieldName As String) As String
         For Each fieldInfo As FieldInfo In type.GetFields()
             If fieldInfo.Name = fieldName Then
-                ' Passing Nothing as the target reads a Shared or Const field; GetFields lists
-                ' public fields only, matched here by exact, case-sensitive name.
+                ' GetFields lists public fields only, matched here by exact, case-sensitive name. A
+                ' Const is read from metadata, which also works on a type loaded ReflectionOnly;
+                ' passing Nothing as the target reads a Shared field.
+                If fieldInfo.IsLiteral Then Return fieldInfo.GetRawConstantValue().ToString()
                 Return fieldInfo.GetValue(Nothing).ToString()
             End If
         Next fieldInfo
