@@ -65,7 +65,7 @@ Friend Class frmInv
         Close()
     End Sub
 
-    Private Sub lraInv_ReadingStarted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub lraInv_ReadingStarted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lraInv.ReadingStarted
         ' Inform framework that one wants to know about bookmark events
         ' and speech stops
         lngBookMark = 0
