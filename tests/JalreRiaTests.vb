@@ -13,31 +13,25 @@ Public Class JalreRiaTests
 
     ''' <summary>
     ''' Starts the program through its Sub Main and runs the script on its window once the window is
-    ''' up; closes the window when the script has not, so that Main returns.
+    ''' up; closes the window, silenced, when the script has not, so that Main returns.
     ''' </summary>
     Private Shared Function RunProgram(script As Action(Of frmInv)) As frmInv
         JalreRia.My.MyProject.Forms.frmCTLApp = Nothing
         Dim form As frmInv = Nothing
-        Dim failure As Runtime.ExceptionServices.ExceptionDispatchInfo = Nothing
-        Dim onIdle As EventHandler = Nothing
-        onIdle = Sub()
-                     RemoveHandler Application.Idle, onIdle
-                     form = Application.OpenForms.OfType(Of frmInv)().First()
-                     Try
-                         script(form)
-                     Catch ex As Exception
-                         failure = Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex)
-                     End Try
-                     If Not form.IsDisposed Then
-                         App.NotifyOnBookMark = Nothing
-                         App.NotifyOnSpeechStopped = Nothing
-                         ShutUp()
-                         form.Close()
-                     End If
-                 End Sub
-        AddHandler Application.Idle, onIdle
-        modCTLApp.Main()
-        If failure IsNot Nothing Then failure.Throw()
+        Drive(AddressOf modCTLApp.Main,
+              ("frmInv", Sub(f)
+                             form = CType(f, frmInv)
+                             Try
+                                 script(form)
+                             Finally
+                                 If Not form.IsDisposed Then
+                                     App.NotifyOnBookMark = Nothing
+                                     App.NotifyOnSpeechStopped = Nothing
+                                     ShutUp()
+                                     form.Close()
+                                 End If
+                             End Try
+                         End Sub))
         Return form
     End Function
 

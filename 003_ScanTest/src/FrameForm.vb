@@ -22,6 +22,8 @@ Friend Class FrameForm
 		TM = TopText.Text
 		RM = RightText.Text
 		BM = BottomText.Text
+		' Under Mono only a DialogResult gives the disabled main window back its input.
+		Me.DialogResult = System.Windows.Forms.DialogResult.OK
 		Me.Hide()
 	End Sub
 End Class

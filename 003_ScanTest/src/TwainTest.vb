@@ -8,9 +8,6 @@ Friend Class TwainTest
     Private Declare Function GetTempPath Lib "kernel32" Alias "GetTempPathA" (ByVal nBufferLength As Integer, ByVal lpBuffer As String) As Integer
     Private Declare Function GetTempFileName Lib "kernel32" Alias "GetTempFileNameA" (ByVal lpszPath As String, ByVal lpPrefixString As String, ByVal wUnique As Integer, ByVal lpTempFileName As String) As Integer
 
-    Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpszOp As String, ByVal lpszFile As String, ByVal lpszParams As String, ByVal lpszDir As String, ByVal FsShowCmd As Integer) As Integer
-    Private Declare Function GetDesktopWindow Lib "user32" () As Integer
-
 
     'Unchecks the pixel type menu items so that only one can be checked at a time.
     Private Sub UncheckAll()
@@ -286,10 +283,9 @@ ErrHandler:
         ScanCount = ScanCount + 1
         StatusBar.SimpleText = "Scan " & ScanCount & " Done. File name = " & Twain.FileName
         If MarathonMode.CheckState = System.Windows.Forms.CheckState.Unchecked Then
-            ' The scanned file is opened with whatever program is associated with its type. Show
-            ' command 1 opens it in a normal window.
-            Dim DesktopHandle As Integer = GetDesktopWindow()
-            ShellExecute(DesktopHandle, "Open", Twain.FileName, "", "", 1)
+            ' The scanned file is opened with whatever program is associated with its type:
+            ' xdg-open finds it, as Mono's shell execute does not fall back to it.
+            Process.Start("xdg-open", """" & Twain.FileName & """")
         Else
             ' Val yields 0 for empty or non-numeric text. Timer.Interval rejects values below 1.
             MarathonModeTimer.Interval = Val(Interval.Text)

@@ -50,7 +50,7 @@ NoPrompt:
         End If
         ' When the launch details cannot be handed on, the test scanning window opens instead.
         If CType(stiItf, TWAININTERFACELib.ISTIInterface).SendLaunchInformationToReceiver(launchType, idx) = False Then
-            app.Show()
+            System.Windows.Forms.Application.Run(app)
         End If
     End Sub
 End Module
