@@ -94,7 +94,9 @@ Public Class PatcherCommonTests
             Assert.True(SaveRegistrySettingQuiet(DALNELIO_KEY, "InstallDateTime", "12/3/9 4:5:6"))
             Assert.Equal(123654 Xor 5, EncryptValue(5))
         Finally
-            Registry.LocalMachine.DeleteSubKeyTree(DALNELIO_KEY, False)
+            Using key = Registry.LocalMachine.OpenSubKey(DALNELIO_KEY, True)
+                key.DeleteValue("InstallDateTime", False)
+            End Using
         End Try
     End Sub
 
