@@ -15,12 +15,11 @@ Public Class JalreRiaTests
     ''' Starts the program through its Sub Main and runs the script on its window once the window is
     ''' up; closes the window, silenced, when the script has not, so that Main returns.
     ''' </summary>
-    Private Shared Function RunProgram(script As Action(Of frmInv)) As frmInv
+    Private Shared Sub RunProgram(script As Action(Of frmInv))
         JalreRia.My.MyProject.Forms.frmCTLApp = Nothing
-        Dim form As frmInv = Nothing
         Drive(AddressOf modCTLApp.Main,
               ("frmInv", Sub(f)
-                             form = CType(f, frmInv)
+                             Dim form = CType(f, frmInv)
                              Try
                                  script(form)
                              Finally
@@ -32,8 +31,7 @@ Public Class JalreRiaTests
                                  End If
                              End Try
                          End Sub))
-        Return form
-    End Function
+    End Sub
 
     ''' <summary>The text colour where the words stand; Mono keeps no background colour per character.</summary>
     Private Shared Function UnitColor(box As LoudRTB.LoudRTB, words As String) As Color
@@ -76,10 +74,10 @@ Public Class JalreRiaTests
     <Fact>
     Public Sub OkUnregistersSilencesAndEndsTheProgram()
         Dim stillOpen As Boolean
-        Dim form = RunProgram(Sub(f)
-                                  f.lcbOK.PerformClick()
-                                  stillOpen = Not f.IsDisposed
-                              End Sub)
+        RunProgram(Sub(f)
+                       f.lcbOK.PerformClick()
+                       stillOpen = Not f.IsDisposed
+                   End Sub)
         Assert.False(stillOpen)
         Assert.Null(App.NotifyOnBookMark)
         Assert.Null(App.NotifyOnSpeechStopped)
