@@ -176,6 +176,9 @@ Public Class ScanTestTests
                                      Assert.Equal(200, t.MarathonModeTimer.Interval)
                                      Assert.True(t.MarathonModeTimer.Enabled)
                                      Assert.True(PumpUntil(Function() Status(t).StartsWith("Scan 2 Done")))
+                                     ' With no interval given the next scan follows at once.
+                                     t.Interval.Text = ""
+                                     Assert.True(PumpUntil(Function() Status(t).StartsWith("Scan 4 Done")))
                                      t.MarathonMode.CheckState = CheckState.Unchecked
                                      t.Close()
                                  End Sub))
@@ -226,6 +229,13 @@ Public Class ScanTestTests
 
     <Fact>
     Public Sub SwitchesReachTheScanner()
+        ' A preference the scanner already holds shows checked when the window loads, and stays.
+        Using t As New TwainTest
+            t.Twain.SCLPreferred = True
+            t.Show()
+            Assert.Equal(CheckState.Checked, t.SCLPref.CheckState)
+            Assert.True(t.Twain.SCLPreferred)
+        End Using
         RunScanTest({}, OnWindow(Sub(t)
                                      t.SCLPref.CheckState = CheckState.Checked
                                      Assert.True(t.Twain.SCLPreferred)

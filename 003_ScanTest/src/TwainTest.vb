@@ -87,11 +87,9 @@ Friend Class TwainTest
         If scl Then
             SCLPref.CheckState = System.Windows.Forms.CheckState.Checked
         Else
-
+            SCLPref.CheckState = System.Windows.Forms.CheckState.Unchecked
         End If
 
-
-        SCLPref.CheckState = System.Windows.Forms.CheckState.Unchecked
 
 
         Dim iTemp1 As Integer
@@ -230,21 +228,26 @@ Friend Class TwainTest
 
     Sub STIRegister_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles STIRegister.Click
         Dim objSTI As Object
-        ' Any error, including a missing STIInterface class, skips to the end without a message.
+        ' A cancelled dialog registers nothing. Any error, including a missing STIInterface class,
+        ' is shown.
         On Error GoTo ErrHandler
-        OpenDlgOpen.ShowDialog()
+        If OpenDlgOpen.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then Exit Sub
         objSTI = CreateObject("TWAINInterface.STIInterface")
         objSTI.RegisterSTILaunch(OpenDlgOpen.FileName, OpenDlgOpen.FileName)
+        Exit Sub
 ErrHandler:
+        MsgBox(Err.Description)
     End Sub
 
     Sub STIUnregister_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles STIUnregister.Click
         Dim objSTI As Object
         On Error GoTo ErrHandler
-        OpenDlgOpen.ShowDialog()
+        If OpenDlgOpen.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then Exit Sub
         objSTI = CreateObject("TWAINInterface.STIInterface")
         objSTI.UnregisterSTILaunch(OpenDlgOpen.FileName)
+        Exit Sub
 ErrHandler:
+        MsgBox(Err.Description)
     End Sub
 
     Sub StopScan_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles StopScan.Click
@@ -287,8 +290,9 @@ ErrHandler:
             ' xdg-open finds it, as Mono's shell execute does not fall back to it.
             Process.Start("xdg-open", """" & Twain.FileName & """")
         Else
-            ' Val yields 0 for empty or non-numeric text. Timer.Interval rejects values below 1.
-            MarathonModeTimer.Interval = Val(Interval.Text)
+            ' Val yields 0 for empty or non-numeric text. Timer.Interval rejects values below 1, so
+            ' the next scan then follows at once.
+            MarathonModeTimer.Interval = Math.Max(1, Val(Interval.Text))
             MarathonModeTimer.Enabled = True
         End If
     End Sub
