@@ -22,18 +22,8 @@ Namespace TWAININTERFACELib
         STI_LAUNCHINFO_EMAIL = 5
     End Enum
 
-    Public Interface ISTIInterface
-        Function GetSTILaunchInformation(ByRef deviceName As String) As enumLaunchType
-        Sub ConfigureLaunchTypeForButton(ByVal launchType As enumLaunchType)
-        Sub RegisterSTILaunch(ByVal appName As String, ByVal commandLine As String)
-        Sub UnregisterSTILaunch(ByVal appName As String)
-        Function GetRunningApplications() As String()
-        Function SendLaunchInformationToReceiver(ByVal launchType As enumLaunchType, ByVal idx As Integer) As Boolean
-    End Interface
-
     <ProgId("TWAINInterface.STIInterface")>
     Public Class STIInterface
-        Implements ISTIInterface
 
         Public Const STI_KEY As String = "Software\TWAINInterface\STI"
 
@@ -43,7 +33,7 @@ Namespace TWAININTERFACELib
         Private device As String
         Private stiEvent As String
 
-        Public Function GetSTILaunchInformation(ByRef deviceName As String) As enumLaunchType Implements ISTIInterface.GetSTILaunchInformation
+        Public Function GetSTILaunchInformation(ByRef deviceName As String) As enumLaunchType
             device = Nothing
             stiEvent = Nothing
             For Each arg As String In LaunchArguments
@@ -59,27 +49,27 @@ Namespace TWAININTERFACELib
             End Using
         End Function
 
-        Public Sub ConfigureLaunchTypeForButton(ByVal launchType As enumLaunchType) Implements ISTIInterface.ConfigureLaunchTypeForButton
+        Public Sub ConfigureLaunchTypeForButton(ByVal launchType As enumLaunchType)
             If device Is Nothing Then Return
             Using buttons As RegistryKey = Registry.CurrentUser.CreateSubKey(STI_KEY & "\Buttons\" & device)
                 buttons.SetValue(stiEvent, CInt(launchType), RegistryValueKind.DWord)
             End Using
         End Sub
 
-        Public Sub RegisterSTILaunch(ByVal appName As String, ByVal commandLine As String) Implements ISTIInterface.RegisterSTILaunch
+        Public Sub RegisterSTILaunch(ByVal appName As String, ByVal commandLine As String)
             Using receivers As RegistryKey = Registry.CurrentUser.CreateSubKey(STI_KEY & "\Receivers")
                 receivers.SetValue(appName, commandLine)
             End Using
         End Sub
 
-        Public Sub UnregisterSTILaunch(ByVal appName As String) Implements ISTIInterface.UnregisterSTILaunch
+        Public Sub UnregisterSTILaunch(ByVal appName As String)
             Using receivers As RegistryKey = Registry.CurrentUser.CreateSubKey(STI_KEY & "\Receivers")
                 receivers.DeleteValue(appName, False)
             End Using
         End Sub
 
         ''' <summary>The registered receivers, which stand in for the running ones, in name order.</summary>
-        Public Function GetRunningApplications() As String() Implements ISTIInterface.GetRunningApplications
+        Public Function GetRunningApplications() As String()
             Using receivers As RegistryKey = Registry.CurrentUser.OpenSubKey(STI_KEY & "\Receivers")
                 If receivers Is Nothing Then Return New String() {}
                 Dim names As String() = receivers.GetValueNames()
@@ -89,7 +79,7 @@ Namespace TWAININTERFACELib
         End Function
 
         ''' <summary>Writes the launch where receiver idx reads it: under Launches, by the receiver's name.</summary>
-        Public Function SendLaunchInformationToReceiver(ByVal launchType As enumLaunchType, ByVal idx As Integer) As Boolean Implements ISTIInterface.SendLaunchInformationToReceiver
+        Public Function SendLaunchInformationToReceiver(ByVal launchType As enumLaunchType, ByVal idx As Integer) As Boolean
             Dim apps As String() = GetRunningApplications()
             If idx < 0 OrElse idx >= apps.Length Then Return False
             If launchType = enumLaunchType.STI_LAUNCHINFO_UNKNOWN OrElse launchType = enumLaunchType.STI_LAUNCHINFO_NOAPPTOLAUNCH Then Return False

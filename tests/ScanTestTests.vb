@@ -81,7 +81,7 @@ Public Class ScanTestTests
 
     <Fact>
     Public Sub AsksForTheButtonsFunctionAndTheReceiverAndHandsTheLaunchOn()
-        Dim sti As ISTIInterface = New STIInterface
+        Dim sti As New STIInterface
         RunScanTest({"/StiDevice:Scanner1", "/StiEvent:Button1"},
                     Sub()
                         ' The program ended after handing the launch to Beta; the button keeps its function.
@@ -282,7 +282,7 @@ Public Class ScanTestTests
     <Fact>
     Public Sub StiMenuRegistersAndUnregistersAProgram()
         Dim program = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "xunit.console.exe")
-        Dim sti As ISTIInterface = New STIInterface
+        Dim sti As New STIInterface
         RunScanTest({},
                     OnWindow(Sub(t) t.STIRegister.PerformClick()),
                     PickFile(program),

@@ -17,13 +17,13 @@ Module modMain
         Dim idx As Integer = 0
 
         ' launchTypeStr is filled through this call and is later reported as the scanner.
-        launchType = CType(stiItf, TWAININTERFACELib.ISTIInterface).GetSTILaunchInformation(launchTypeStr)
+        launchType = stiItf.GetSTILaunchInformation(launchTypeStr)
 
         If (launchType = TWAININTERFACELib.enumLaunchType.STI_LAUNCHINFO_UNKNOWN) Then
             configDlg.ShowDialog()
             ' A buttonFn of 0 means no function was chosen, so the launch type stays unknown.
             If (configDlg.buttonFn <> 0) Then
-                Call CType(stiItf, TWAININTERFACELib.ISTIInterface).ConfigureLaunchTypeForButton(configDlg.buttonFn)
+                stiItf.ConfigureLaunchTypeForButton(configDlg.buttonFn)
                 launchType = configDlg.buttonFn
             End If
             configDlg.Close()
@@ -35,7 +35,7 @@ Module modMain
             Dim apps As String() = Nothing
             LaunchInfo = LaunchInfo & "; Scanner = " & launchTypeStr
 
-            apps = CType(stiItf, TWAININTERFACELib.ISTIInterface).GetRunningApplications()
+            apps = stiItf.GetRunningApplications()
             ' If apps is Nothing or empty, UBound raises an error and control jumps past the
             ' prompt with idx still 0.
             On Error GoTo NoPrompt
@@ -49,7 +49,7 @@ Module modMain
 NoPrompt:
         End If
         ' When the launch details cannot be handed on, the test scanning window opens instead.
-        If CType(stiItf, TWAININTERFACELib.ISTIInterface).SendLaunchInformationToReceiver(launchType, idx) = False Then
+        If stiItf.SendLaunchInformationToReceiver(launchType, idx) = False Then
             System.Windows.Forms.Application.Run(app)
         End If
     End Sub
