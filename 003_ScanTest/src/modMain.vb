@@ -9,15 +9,15 @@ Module modMain
     Public Sub Main()
 
         Dim launchType As TWAININTERFACELib.enumLaunchType
-        Dim launchTypeStr As String = ""
+        Dim deviceName As String = ""
         Dim stiItf As TWAININTERFACELib.STIInterface = New TWAININTERFACELib.STIInterface
         Dim configDlg As ConfigButtonDlg = New ConfigButtonDlg
         Dim app As TwainTest = New TwainTest
         Dim selectDlg As SelectAppDlg = New SelectAppDlg
         Dim idx As Integer = 0
 
-        ' launchTypeStr is filled through this call and is later reported as the scanner.
-        launchType = stiItf.GetSTILaunchInformation(launchTypeStr)
+        ' deviceName is filled through this call and is later reported as the scanner.
+        launchType = stiItf.GetSTILaunchInformation(deviceName)
 
         If (launchType = TWAININTERFACELib.enumLaunchType.STI_LAUNCHINFO_UNKNOWN) Then
             configDlg.ShowDialog()
@@ -33,7 +33,7 @@ Module modMain
 
         If (launchType <> TWAININTERFACELib.enumLaunchType.STI_LAUNCHINFO_NOAPPTOLAUNCH) Then
             Dim apps As String() = Nothing
-            LaunchInfo = LaunchInfo & "; Scanner = " & launchTypeStr
+            LaunchInfo = LaunchInfo & "; Scanner = " & deviceName
 
             apps = stiItf.GetRunningApplications()
             ' If apps is Nothing or empty, UBound raises an error and control jumps past the
