@@ -18,9 +18,8 @@ Friend Class TwainTest
 
     Private Sub AccuPageBtn_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AccuPageBtn.CheckStateChanged
         Dim AccuPage As Boolean
-        ' Only Unchecked (0) turns the option off. Indeterminate counts as on.
-        Dim AccuPageBtnCheckState As Short = AccuPageBtn.CheckState
-        If AccuPageBtnCheckState = 0 Then
+        ' Only Unchecked turns the option off. Indeterminate counts as on.
+        If AccuPageBtn.CheckState = System.Windows.Forms.CheckState.Unchecked Then
             AccuPage = False
         Else
             AccuPage = True
@@ -29,9 +28,7 @@ Friend Class TwainTest
     End Sub
 
     Sub AcquireMenu_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AcquireMenu.Click
-        Dim MarathonCheckState As Short = MarathonMode.CheckState
-
-        If MarathonCheckState <> 0 Then
+        If MarathonMode.CheckState <> System.Windows.Forms.CheckState.Unchecked Then
             If Twain.ADFReady Then
             End If
         End If
@@ -74,13 +71,13 @@ Friend Class TwainTest
     End Sub
 
     Private Sub TwainTest_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        Dim lpBuffer As String
+        Dim tempPath As String
         Dim scl As Boolean
 
-        lpBuffer = System.IO.Path.GetTempPath
-        ' GetTempPath returns a path ending in a backslash. FileName is set only here, so every
+        tempPath = System.IO.Path.GetTempPath
+        ' GetTempPath returns a path ending in a separator. FileName is set only here, so every
         ' scan targets the same path.
-        Twain.FileName = lpBuffer + "ScanTest.tif"
+        Twain.FileName = tempPath + "ScanTest.tif"
 
         scl = Twain.SCLPreferred
 
@@ -90,10 +87,6 @@ Friend Class TwainTest
             SCLPref.CheckState = System.Windows.Forms.CheckState.Unchecked
         End If
 
-
-
-        Dim iTemp1 As Integer
-        iTemp1 = Twain.SourceCount
 
         StatusBar.Panels.ControlDefault(2).Text = modMain.LaunchInfo + " "
 
@@ -258,7 +251,7 @@ ErrHandler:
     Private Sub Twain_InitializationDone(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Twain.InitializationDone
         ' Sources2 is read from 1 to SourceCount, so list item i-1 holds source i. With no sources
         ' the loop adds nothing.
-        For i As Object = 1 To Twain.SourceCount
+        For i As Integer = 1 To Twain.SourceCount
             List.Items.Add(Twain.Sources2(i))
         Next i
 
