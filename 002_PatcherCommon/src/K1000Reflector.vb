@@ -23,8 +23,6 @@ Public Module K1000Reflector
         Dim version As String = ""
 
         Try
-            Dim friendlyName As String = AppDomain.CurrentDomain.FriendlyName
-
             ' Make a helper AppDomain
             Dim tempDomain As AppDomain = AppDomain.CreateDomain("TemporaryAppDomain")
 
@@ -40,7 +38,7 @@ Public Module K1000Reflector
                 ' logs to this domain's file.
                 tempDomain.SetData(LOG_FILE_DATA_NAME, GetLogFilePath())
 
-                ' This call creates the assembly in the teop (helper) AppDomain
+                ' This call creates the assembly in the temp (helper) AppDomain
                 ' calls the callback, and grabs the value.
                 tempDomain.DoCallBack(AddressOf GetK1000VersionUsingTempAppDomainCallback)
                 ' The callback always overwrites the "unknown" default with its own result, which
@@ -70,14 +68,13 @@ Public Module K1000Reflector
         ' at the end.
         Dim version As String = ""
         Dim thisDomain As AppDomain = AppDomain.CurrentDomain
-        Dim friendlyName As String = thisDomain.FriendlyName
 
         Try
             ' Hook on event resolver for assemblies with dependencies to other assemblies
             AddHandler thisDomain.ReflectionOnlyAssemblyResolve, AddressOf MyReflectionOnlyLoadHandler
 
             ' This is where the target assembly is really loaded in the new AppDomain and inspected by .NET.
-            Dim classObject As Assembly = Assembly.ReflectionOnlyLoadFrom(Convert.ToString(thisDomain.GetData("K1000ExeName")))
+            Dim targetAssembly As Assembly = Assembly.ReflectionOnlyLoadFrom(Convert.ToString(thisDomain.GetData("K1000ExeName")))
 
             ' This is how we get the value of the constant, but we must use enumerable, I guess not to abort the
             ' process when a class or object is too complex for some reasons.
@@ -85,7 +82,7 @@ Public Module K1000Reflector
 
             Try
                 ' This is the simplest way to go
-                types = classObject.GetTypes()
+                types = targetAssembly.GetTypes()
             Catch ex As ReflectionTypeLoadException
                 ' A failure may happen for complex objects (like a mix of CAB, VSTO and tons of dependencies)
                 ' Get the types we can inspect and go on
@@ -95,17 +92,17 @@ Public Module K1000Reflector
             ' Extract the single class we are interested in and dump the static constant's value.
             Dim targetItems As New List(Of Type)()
 
-            For Each detail In types
+            For Each candidateType In types
                 ' When the load fails partway, ReflectionTypeLoadException.Types holds Nothing for
                 ' each type that could not load, so those entries are skipped.
-                If detail IsNot Nothing Then
+                If candidateType IsNot Nothing Then
                     ' Only the first type found in this namespace is used.
-                    If detail.Namespace = "Welnemex1000.DALNELIO.Common.Defs.VB" Then
-                        targetItems.Add(detail)
+                    If candidateType.Namespace = "Welnemex1000.DALNELIO.Common.Defs.VB" Then
+                        targetItems.Add(candidateType)
                         Exit For
                     End If
                 End If
-            Next detail
+            Next candidateType
 
             ' If no type matched, targetItems(0) throws, and the catch leaves version empty.
             version = GetFieldValueAsStringForFieldName(targetItems(0), "K1000_PRODUCT_VERSION")
